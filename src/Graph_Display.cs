@@ -272,7 +272,6 @@ namespace _selrimex_Wideband_O2
 		
 		private void Graph_Display_Load(object sender, EventArgs e)
 		{
-			GuiUpdateWorker1.RunWorkerAsync();
 			ChartAFR.BackColor = Color.Black;
 			ChartAFR.ForeColor = Color.White;
 			ChartAFR.ChartAreas[0].AxisX.LineColor = Color.White;
@@ -334,6 +333,7 @@ namespace _selrimex_Wideband_O2
 				label_AFRValue[X].Width = (int)Math.Round((double)FlowPanelBottom.Width / 5d);
 				FlowPanelBottom.Controls.Add(label_AFRValue[X]);
 			}
+			GuiUpdateWorker1.RunWorkerAsync();
 		}
 
 		public void AddChartAFRData(double[] AFRValue, double[] EGTValue)
