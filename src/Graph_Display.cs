@@ -333,7 +333,7 @@ namespace _selrimex_Wideband_O2
 				label_AFRValue[X].Width = (int)Math.Round((double)FlowPanelBottom.Width / 5d);
 				FlowPanelBottom.Controls.Add(label_AFRValue[X]);
 			}
-			GuiUpdateWorker1.RunWorkerAsync();
+			this.BeginInvoke(new MethodInvoker(GuiUpdateWorker1.RunWorkerAsync));
 		}
 
 		public void AddChartAFRData(double[] AFRValue, double[] EGTValue)

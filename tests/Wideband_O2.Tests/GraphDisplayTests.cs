@@ -42,8 +42,6 @@ namespace Wideband_O2.Tests
 			{
 				graph.Show();
 				Pump(() => graph.label_AFRValue.Take(10).All(label => !label.Visible));
-				// That first update may still be ending on the worker's own thread.
-				Settle(100);
 				test(graph);
 				graph.Close();
 			}
