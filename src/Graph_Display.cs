@@ -5,8 +5,6 @@ using System.Data;
 using System.Diagnostics;
 using System.Drawing;
 using System.Runtime.CompilerServices;
-using Microsoft.VisualBasic;
-using Microsoft.VisualBasic.CompilerServices;
 using System.Windows.Forms;
 using System.Windows.Forms.DataVisualization.Charting;
 using _selrimex_Wideband_O2.My;
@@ -66,7 +64,6 @@ namespace _selrimex_Wideband_O2
 			System.Windows.Forms.DataVisualization.Charting.ChartArea ChartArea1 = new System.Windows.Forms.DataVisualization.Charting.ChartArea();
 			var resources = new System.ComponentModel.ComponentResourceManager(typeof(Graph_Display));
 			var Series1 = new System.Windows.Forms.DataVisualization.Charting.Series();
-			System.Windows.Forms.DataVisualization.Charting.Series Series10;
 			var Series2 = new System.Windows.Forms.DataVisualization.Charting.Series();
 			var Series3 = new System.Windows.Forms.DataVisualization.Charting.Series();
 			var Series4 = new System.Windows.Forms.DataVisualization.Charting.Series();
@@ -75,7 +72,7 @@ namespace _selrimex_Wideband_O2
 			var Series7 = new System.Windows.Forms.DataVisualization.Charting.Series();
 			var Series8 = new System.Windows.Forms.DataVisualization.Charting.Series();
 			var Series9 = new System.Windows.Forms.DataVisualization.Charting.Series();
-			Series10 = new System.Windows.Forms.DataVisualization.Charting.Series();
+			var Series10 = new System.Windows.Forms.DataVisualization.Charting.Series();
 			this.ChartAFR = new System.Windows.Forms.DataVisualization.Charting.Chart();
 			this.GuiUpdateWorker1 = new System.ComponentModel.BackgroundWorker();
 			this.FlowPanelBottom = new System.Windows.Forms.FlowLayoutPanel();
@@ -134,7 +131,7 @@ namespace _selrimex_Wideband_O2
 			this.FlowPanelBottom.BackColor = System.Drawing.Color.Transparent;
 			this.FlowPanelBottom.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None;
 			this.FlowPanelBottom.Dock = System.Windows.Forms.DockStyle.Bottom;
-			this.FlowPanelBottom.Font = new System.Drawing.Font("Microsoft Sans Serif", 24, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, Conversions.ToByte("0"));
+			this.FlowPanelBottom.Font = new System.Drawing.Font("Microsoft Sans Serif", 24, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
 			this.FlowPanelBottom.Location = new System.Drawing.Point(0, 421);
 			this.FlowPanelBottom.Margin = new System.Windows.Forms.Padding(0);
 			this.FlowPanelBottom.MinimumSize = new System.Drawing.Size(0, 50);
@@ -220,11 +217,9 @@ namespace _selrimex_Wideband_O2
 		{
 			while (this.Visible)
 			{
-				if (Dirty_Graph & !HoldGraph)
+				if (Dirty_Graph && !HoldGraph)
 				{
-					var evt = UpdateGraphGui;
-					if (evt != null)
-						evt();
+					UpdateGraphGui?.Invoke();
 				}
 			}
 		}
@@ -287,13 +282,10 @@ namespace _selrimex_Wideband_O2
 			ChartAFR.ChartAreas[0].AxisY.Maximum = 20;
 			ChartAFR.ChartAreas[0].AxisY.Minimum = 10;
 			
-			int xPos;
-			var loopTo = 9;
-			for (xPos = 0; xPos <= loopTo; xPos++)
+			for (int xPos = 0; xPos <= 9; xPos++)
 			{
-				Series ChartAFR_Series;
-				ChartAFR_Series = ChartAFR.Series[xPos];
-				ChartAFR_Series.Name = "AFR-" + Conversions.ToString(xPos);
+				Series ChartAFR_Series = ChartAFR.Series[xPos];
+				ChartAFR_Series.Name = "AFR-" + xPos;
 				ChartAFR_Series.Color = Color.LimeGreen;
 				ChartAFR_Series.LabelForeColor = Color.LightYellow;
 				ChartAFR_Series.LabelBackColor = Color.Transparent;
@@ -305,8 +297,7 @@ namespace _selrimex_Wideband_O2
 				ChartAFR_Series.Font = new Font("Arial", 8, FontStyle.Italic);
 				ChartAFR_Series.CustomProperties = "PixelPointWidth = 25";
 				ChartAFR_Series.ChartType = SeriesChartType.Spline;
-				ChartAFR_Series.ToolTip = "Controller: " + Conversions.ToString(xPos);
-				ChartAFR_Series = null;
+				ChartAFR_Series.ToolTip = "Controller: " + xPos;
 			}
 			ChartAFR.Series[0].Color = Color.Yellow;
 			ChartAFR.Series[1].Color = Color.Orange;
@@ -318,19 +309,17 @@ namespace _selrimex_Wideband_O2
 			ChartAFR.Series[7].Color = Color.Tan;
 			ChartAFR.Series[8].Color = Color.Violet;
 			ChartAFR.Series[9].Color = Color.White;
-			int X;
-			var loopTo1 = 9;
-			for (X = 0; X <= loopTo1; X++)
+			for (int X = 0; X <= 9; X++)
 			{
 				label_AFRValue[X] = new Label();
 				label_AFRValue[X].BackColor = Color.Transparent;
 				label_AFRValue[X].Font = labelFont;
 				label_AFRValue[X].ForeColor = ChartAFR.Series[X].Color;
-				label_AFRValue[X].Name = "label_AFRValue" + Conversions.ToString(X);
-				label_AFRValue[X].Text = Conversions.ToString(X) + "-99.9:1";
+				label_AFRValue[X].Name = "label_AFRValue" + X;
+				label_AFRValue[X].Text = X + "-99.9:1";
 				label_AFRValue[X].TextAlign = ContentAlignment.MiddleCenter;
 				label_AFRValue[X].Height = 35;
-				label_AFRValue[X].Width = (int)Math.Round((double)FlowPanelBottom.Width / 5d);
+				label_AFRValue[X].Width = (int)Math.Round(FlowPanelBottom.Width / 5d);
 				FlowPanelBottom.Controls.Add(label_AFRValue[X]);
 			}
 			this.BeginInvoke(new MethodInvoker(GuiUpdateWorker1.RunWorkerAsync));
@@ -340,11 +329,9 @@ namespace _selrimex_Wideband_O2
 		{
 			if (this.Visible)
 			{
-				if (AFRValue.Count() < 10 | EGTValue.Count() < 10)
+				if (AFRValue.Count() < 10 || EGTValue.Count() < 10)
 					return;
-				int X;
-				var loopTo = 9;
-				for (X = 0; X <= loopTo; X++)
+				for (int X = 0; X <= 9; X++)
 				{
 					if (!EGTGraph)
 					{
@@ -373,20 +360,14 @@ namespace _selrimex_Wideband_O2
 				{
 					this.Invoke(new GuiUpdateDelegate(UpdateChart));
 				}
-				catch (Exception ex)
+				catch (Exception)
 				{
-					ProjectData.SetProjectError(ex);
-					Exception er = ex;
-					ProjectData.ClearProjectError();
 				}
 			}
 			else
 			{
-				int cWidth;
-				cWidth = (int)Math.Round(FlowPanelBottom.Width / 6d);
-				int X;
-				var loopTo = 9;
-				for (X = 0; X <= loopTo; X++)
+				int cWidth = (int)Math.Round(FlowPanelBottom.Width / 6d);
+				for (int X = 0; X <= 9; X++)
 				{
 					if (cWidth != label_AFRValue[X].Width)
 						label_AFRValue[X].Width = cWidth;
@@ -402,20 +383,19 @@ namespace _selrimex_Wideband_O2
 						}
 						else
 						{
-							ChartAFR.ChartAreas[0].AxisY.Maximum = Conversions.ToDouble(MySettingsProperty.Settings.Lambda) * 1.5;
-							ChartAFR.ChartAreas[0].AxisY.Minimum = Conversions.ToDouble(MySettingsProperty.Settings.Lambda) * 0.5;
+							ChartAFR.ChartAreas[0].AxisY.Maximum = MySettingsProperty.Settings.Lambda * 1.5;
+							ChartAFR.ChartAreas[0].AxisY.Minimum = MySettingsProperty.Settings.Lambda * 0.5;
 						}
-						string AfrTxt;
-						AfrTxt = AFR_Array[X].ToString("0.0");
+						string AfrTxt = AFR_Array[X].ToString("0.0");
 						if (EGTGraph)
 						{
 							AfrTxt = AFR_Array[X].ToString("0");
-							label_AFRValue[X].Text = Conversions.ToString(X) + "[ " + AfrTxt + "c ]";
+							label_AFRValue[X].Text = X + "[ " + AfrTxt + "c ]";
 							this.Text = "Graph Display: EGT";
 						}
 						else
 						{
-							label_AFRValue[X].Text = Conversions.ToString(X) + "[ " + AfrTxt + ":1 ]";
+							label_AFRValue[X].Text = X + "[ " + AfrTxt + ":1 ]";
 							this.Text = "Graph Display: AFR (" + MySettingsProperty.Settings.Lambda + ":1)";
 						}
 						label_AFRValue[X].Show();
