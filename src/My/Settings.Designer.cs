@@ -2,8 +2,6 @@ using System;
 using System.ComponentModel;
 using System.Configuration;
 using System.Diagnostics;
-using System.Runtime.CompilerServices;
-using System.Threading;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
 
@@ -18,9 +16,9 @@ namespace _selrimex_Wideband_O2.My
 
         private static bool addedHandler;
 
-        private static object addedHandlerLockObject = RuntimeHelpers.GetObjectValue(new object());
+        private static object addedHandlerLockObject = new object();
 
-        private static MySettings defaultInstance = (MySettings)(global::System.Configuration.ApplicationSettingsBase)global::System.Configuration.SettingsBase.Synchronized(new MySettings());
+        private static MySettings defaultInstance = (MySettings)global::System.Configuration.SettingsBase.Synchronized(new MySettings());
 		
 		#region My.Settings Auto-Save Functionality
 		[global::System.Diagnostics.DebuggerNonUserCodeAttribute(), global::System.ComponentModel.EditorBrowsableAttribute(global::System.ComponentModel.EditorBrowsableState.Advanced)]
@@ -41,23 +39,12 @@ namespace _selrimex_Wideband_O2.My
 				
 				if (!addedHandler)
 				{
-					var objectValue = addedHandlerLockObject;
-					ObjectFlowControl.CheckForSyncLockOnValueType(objectValue);
-					bool lockTaken = false;
-					try
+					lock (addedHandlerLockObject)
 					{
-						Monitor.Enter(objectValue, ref lockTaken);
 						if (!addedHandler)
 						{
 							MyProject.Application.Shutdown += new global::Microsoft.VisualBasic.ApplicationServices.ShutdownEventHandler(MySettings.AutoSaveSettings);
 							addedHandler = true;
-						}
-					}
-					finally
-					{
-						if (lockTaken)
-						{
-							Monitor.Exit(objectValue);
 						}
 					}
 				}
@@ -74,7 +61,7 @@ namespace _selrimex_Wideband_O2.My
 			}
 			set
 			{
-				this["ComPort"] = (string)value;
+				this["ComPort"] = value;
 			}
 		}
 		
@@ -87,7 +74,7 @@ namespace _selrimex_Wideband_O2.My
 			}
 			set
 			{
-				this["BaudRate"] = (int)value;
+				this["BaudRate"] = value;
 			}
 		}
 		
@@ -100,7 +87,7 @@ namespace _selrimex_Wideband_O2.My
 			}
 			set
 			{
-				this["SaveFileLocation"] = (string)value;
+				this["SaveFileLocation"] = value;
 			}
 		}
 		
@@ -113,7 +100,7 @@ namespace _selrimex_Wideband_O2.My
 			}
 			set
 			{
-				this["Lambda"] = (double)value;
+				this["Lambda"] = value;
 			}
 		}
 		
@@ -126,7 +113,7 @@ namespace _selrimex_Wideband_O2.My
 			}
 			set
 			{
-				this["FuelName"] = (string)value;
+				this["FuelName"] = value;
 			}
 		}
 		
@@ -139,7 +126,7 @@ namespace _selrimex_Wideband_O2.My
 			}
 			set
 			{
-				this["Setting"] = (string)value;
+				this["Setting"] = value;
 			}
 		}
 	}
