@@ -19,16 +19,16 @@ namespace _selrimex_Wideband_O2
 		{
 			this.Load += new System.EventHandler(this.Graph_Display_Load);
 			this.UpdateGraphGui += new UpdateGraphGuiEventHandler(UpdateChart);
-			this.label_AFRValue = new Label[11];
+			this.label_AFRValue = new Label[10];
 			this.AFR_Data = new System.Data.DataTable("AFR_Data");
-			CurAfr = new double[11];
-			UnitEnabled = new bool[11];
+			CurAfr = new double[10];
+			UnitEnabled = new bool[10];
 			HoldGraph = false;
 			EGTGraph = false;
 			Dirty_Graph = true;
 			sampleSize = 100;
-			AFR_Array = new double[11];
-			EGT_Array = new double[11];
+			AFR_Array = new double[10];
+			EGT_Array = new double[10];
 			labelFont = new System.Drawing.Font("Microsoft Sans Serif", 18, System.Drawing.FontStyle.Bold);
 			// This call is required by the designer.
 			this.InitializeComponent();

@@ -41,7 +41,7 @@ namespace Wideband_O2.Tests
 			using (var graph = new Graph_Display())
 			{
 				graph.Show();
-				Pump(() => graph.label_AFRValue.Take(10).All(label => !label.Visible));
+				Pump(() => graph.label_AFRValue.All(label => !label.Visible));
 				test(graph);
 				graph.Close();
 			}
